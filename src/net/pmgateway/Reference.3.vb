@@ -1,0 +1,115 @@
+Imports System.ComponentModel
+Imports System.Web.Services
+Imports System.Web.Services.Protocols
+Imports System.Xml.Serialization
+
+Namespace net.pmgateway
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class scheduleMessageCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        ''' <summary>
+        ''' Friend, so only code in this assembly creates these. The array reference is stored, so
+        ''' later changes to that array show up in Result.
+        ''' </summary>
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As Reply
+            Get
+                ' Reading Result throws when the call failed or was cancelled: a
+                ' TargetInvocationException wrapping Error, or an InvalidOperationException. Check
+                ' Error and Cancelled before reading Result.
+                Me.RaiseExceptionIfNecessary
+                ' The reply is element 0 of the results array. A Nothing element comes back as
+                ' Nothing, and any other non-Reply element throws InvalidCastException.
+                Return CType(Me.results(0),Reply)
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class sendWAPPushMessageCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As Reply
+            Get
+                ' As in scheduleMessageCompletedEventArgs, reading Result rethrows a failure or
+                ' cancellation.
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),Reply)
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class sendMessageAsTemplateCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As Reply
+            Get
+                ' As in scheduleMessageCompletedEventArgs, reading Result rethrows a failure or
+                ' cancellation.
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),Reply)
+            End Get
+        End Property
+    End Class
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42"),  _
+     System.Diagnostics.DebuggerStepThroughAttribute(),  _
+     System.ComponentModel.DesignerCategoryAttribute("code")>  _
+    Public Class scheduleMessageAsTemplateCompletedEventArgs
+        Inherits System.ComponentModel.AsyncCompletedEventArgs
+        
+        Private results() As Object
+        
+        Friend Sub New(ByVal results() As Object, ByVal exception As System.Exception, ByVal cancelled As Boolean, ByVal userState As Object)
+            MyBase.New(exception, cancelled, userState)
+            Me.results = results
+        End Sub
+        
+        '''<remarks/>
+        Public ReadOnly Property Result() As Reply
+            Get
+                ' As in scheduleMessageCompletedEventArgs, reading Result rethrows a failure or
+                ' cancellation.
+                Me.RaiseExceptionIfNecessary
+                Return CType(Me.results(0),Reply)
+            End Get
+        End Property
+    End Class
+    
+End Namespace
