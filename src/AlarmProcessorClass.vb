@@ -353,7 +353,7 @@ Public Class AlarmProcessorClass
                                 ' previous reading. Example: the first open reading comes at t0. A
                                 ' reading at t0+7 minutes gives TDiff 7 and cannot alarm. A
                                 ' reading at t0+10 gives 10 and can alarm.
-                                .TS_DateTime(MaxNodeID) = TS
+                                .TSCounter(MaxNodeID) = TS
 
                             End If
 
@@ -361,7 +361,7 @@ Public Class AlarmProcessorClass
                             ' parsed throws, and the catch ends the pass, so the remaining
                             ' channels of this device are not checked.
                             TS_DateTime = TS
-                            TDiff = TS_DateTime - .TS_DateTime(MaxNodeID)
+                            TDiff = TS_DateTime - .TSCounter(MaxNodeID)
 
                         End If
                         .Excursion_Counter(MaxNodeID) += 1
@@ -766,12 +766,12 @@ SkipToNext:
                 ' e-mail address. Without one, the address is passed to Write_WEBSMS instead.
                 If (_SiteSettings.SMTPServer <> "") Then
                     _SMSInterface.Write_SMTPEmail(AlarmMsg, _SiteSettings.Email(i - 1), _SiteSettings)
-                    _SMSInterface.Write_WEBSMS(AlarmMsg, _SiteSettings.SMSRecipient(i - 1), "")
+                    _SMSInterface.Write_WEBSMS(AlarmMsg, _SiteSettings.PhoneNum(i - 1), "")
 
                 Else
-                    _SMSInterface.Write_WEBSMS(AlarmMsg, _SiteSettings.SMSRecipient(i - 1), _SiteSettings.Email(i - 1))
+                    _SMSInterface.Write_WEBSMS(AlarmMsg, _SiteSettings.PhoneNum(i - 1), _SiteSettings.Email(i - 1))
                 End If
-                str = New StringBuilder(_SiteSettings.SMSRecipient(i - 1))
+                str = New StringBuilder(_SiteSettings.PhoneNum(i - 1))
                 str.Append(":")
                 str.Append(AlarmMsg)
                 _logData.Log(str.ToString, MODULE_NAME, TextLogger.clsLog._logLevelType.log)

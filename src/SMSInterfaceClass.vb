@@ -156,7 +156,7 @@ Public Class SMSInterfaceClass
         Dim m_wbsnds As New TALVITRAWebService.Service
 
         If Proxy Then
-            ProxyObject = New Net.WebProxy(ProxyString, True)
+            ProxyObject = New System.Net.WebProxy(ProxyString, True)
             m_wbsnds.Proxy = ProxyObject
 
         End If

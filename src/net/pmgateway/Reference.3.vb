@@ -112,4 +112,20 @@ Namespace net.pmgateway
         End Property
     End Class
     
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42")>  _
+    Public Delegate Sub scheduleMessageCompletedEventHandler(ByVal sender As Object, ByVal e As scheduleMessageCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42")>  _
+    Public Delegate Sub sendWAPPushMessageCompletedEventHandler(ByVal sender As Object, ByVal e As sendWAPPushMessageCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42")>  _
+    Public Delegate Sub sendMessageAsTemplateCompletedEventHandler(ByVal sender As Object, ByVal e As sendMessageAsTemplateCompletedEventArgs)
+    
+    '''<remarks/>
+    <System.CodeDom.Compiler.GeneratedCodeAttribute("System.Web.Services", "2.0.50727.42")>  _
+    Public Delegate Sub scheduleMessageAsTemplateCompletedEventHandler(ByVal sender As Object, ByVal e As scheduleMessageAsTemplateCompletedEventArgs)
+    
 End Namespace
