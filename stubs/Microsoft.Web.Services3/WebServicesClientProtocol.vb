@@ -48,7 +48,7 @@ Namespace Microsoft.Web.Services3
                 If Length = 0 Then Return
                 Dim Envelope As New SoapEnvelope()
                 Try
-                    Envelope.LoadXml(Text.Encoding.UTF8.GetString(ToArray()))
+                    Envelope.Load(New MemoryStream(ToArray()))
                 Catch ex As XmlException
                     Return ' not whole yet
                 End Try
