@@ -4,21 +4,6 @@ Imports Xunit
 
 Public Class ServiceTests
 
-    ''' <summary>
-    ''' Runs the service's own OnStart and OnStop, as the service host does.
-    ''' </summary>
-    Friend Class HostedService
-        Inherits SelriVioService
-
-        Public Sub Start()
-            OnStart(Nothing)
-        End Sub
-
-        Public Sub StopService()
-            OnStop()
-        End Sub
-    End Class
-
     Private Shared Function TickCount() As Integer
         Dim LogFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SelriVio.log")
         Using Reader As New StreamReader(New FileStream(LogFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))

@@ -64,3 +64,63 @@ Public Module TestData
     End Function
 
 End Module
+
+''' <summary>
+''' The service as its host runs it, with its timer stopped so that each test ticks it by hand, and
+''' the run folder (SELRIVIO_RUN) where the stand-ins keep what they get and read what comes in.
+''' </summary>
+Public Class HostedService
+    Inherits SelriVioService
+
+    Public Shared ReadOnly RunFolder As String = Environment.GetEnvironmentVariable("SELRIVIO_RUN")
+
+    Public Sub Start()
+        OnStart(Nothing)
+    End Sub
+
+    Public Sub StopService()
+        OnStop()
+    End Sub
+
+    ''' <summary>
+    ''' Started and stopped again, with what the stand-ins kept so far cleared.
+    ''' </summary>
+    Public Shared Function Idle() As HostedService
+        For Each Name As String In {"mail", "web/commands"}
+            Dim Folder As String = Path.Combine(RunFolder, Name)
+            If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+        Next
+        For Each Name As String In {"web/sent.log", "modem/sent.log", "modem/inbox"}
+            File.Delete(Path.Combine(RunFolder, Name))
+        Next
+        Dim Service As New HostedService
+        Service.Start()
+        Service.StopService()
+        Return Service
+    End Function
+
+    Public Sub Tick()
+        OnTimedEvent(Nothing, Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' The text of a file in the run folder, "" when there is none; line ends as vbLf (XML and
+    ''' the mail server's files keep no vbCr).
+    ''' </summary>
+    Public Shared Function Kept(ByVal Name As String) As String
+        Dim FilePath As String = Path.Combine(RunFolder, Name)
+        Return If(File.Exists(FilePath), File.ReadAllText(FilePath), "").Replace(vbCr, "")
+    End Function
+
+    Public Shared Sub Queue(ByVal Name As String, ByVal Line As String)
+        Dim FilePath As String = Path.Combine(RunFolder, Name)
+        Directory.CreateDirectory(Path.GetDirectoryName(FilePath))
+        File.AppendAllText(FilePath, Line & vbLf)
+    End Sub
+
+    Public Shared Function Mails() As String()
+        Dim Folder As String = Path.Combine(RunFolder, "mail")
+        If Not Directory.Exists(Folder) Then Return New String() {}
+        Return Directory.GetFiles(Folder).OrderBy(Function(f) f).Select(Function(f) File.ReadAllText(f).Replace(vbCr, "")).ToArray()
+    End Function
+End Class

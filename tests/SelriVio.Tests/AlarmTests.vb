@@ -1,0 +1,134 @@
+Imports System.Net
+Imports System.Threading.Tasks
+Imports Xunit
+
+''' <summary>
+''' Alarms on new readings, through the service's own ticks (PLAN.md jobs 3, 4 and 5).
+''' </summary>
+Public Class AlarmTests
+
+    Private ReadOnly T0 As Date = Now.AddMinutes(-30)
+
+    Public Sub New()
+        ResetDatabase()
+    End Sub
+
+    <Fact>
+    Public Sub ReadingAboveLimitForExcursionLimitTicksAlarmsEveryRecipient()
+        AddNode(12, "Cold room", 8, 2, Excursion_Limit:=2)
+        Dim Service As HostedService = HostedService.Idle()
+        AddReading(12, 9, T0)
+        Service.Tick()
+        Assert.Empty(HostedService.Mails())
+        AddReading(12, 9.5, T0.AddMinutes(1))
+        Service.Tick()
+        Dim Alarm As String = "ALARM: Node 12 Cold room" & vbLf & "9.5C exceeds upper limit of 8.0"
+        Dim Mails() As String = HostedService.Mails()
+        Assert.Equal(2, Mails.Length)
+        Assert.Contains("To: ops@site.example", Mails(0))
+        Assert.Contains("To: lead@site.example", Mails(1))
+        Assert.All(Mails, Sub(Mail) Assert.Contains("Subject: North Site", Mail))
+        Assert.All(Mails, Sub(Mail) Assert.Contains(Alarm, Mail))
+        Dim Sent As String = HostedService.Kept("web/sent.log")
+        Assert.Contains("sendSMS nickname=SITECODE destination=+15550001 subject=" & vbLf & Alarm, Sent)
+        Assert.Contains("destination=+15550002 subject=" & vbLf & Alarm, Sent)
+        Assert.True(New NodeInfoClass().UCL_Tripped(12))
+    End Sub
+
+    <Fact>
+    Public Sub WgrWifiBatteryBelowRegistryLimitAlarms()
+        AddNode(40, "Wifi probe", 8, 2, DeviceType:="WGRWIFI")
+        Dim Service As HostedService = HostedService.Idle()
+        AddReading(40, 5, T0)
+        Exec("INSERT INTO WGRWIFINode_status_and_health (NodeID, BatteryStatus, [Timestamp]) VALUES (40, 20, @p0)", Stamp(T0))
+        Service.Tick()
+        Assert.Contains("BatteryStatus =20 is below BatteryVoltageTripLimit(30)", HostedService.Kept("web/sent.log"))
+        Assert.True(New NodeInfoClass().Battery_Tripped(40))
+    End Sub
+
+    ''' <summary>
+    ''' Channels: low stage (200), high stage (201), temperature (202), door switch (203).
+    ''' </summary>
+    <Fact>
+    Public Sub FreezerChannelAlarmsAndDoorOnlyAfterDoorOpenTime()
+        AddNode(200, "Freezer A", 10, -1, 200, "WTR")
+        AddNode(201, "Freezer A", 10, -1, 200, "WTR")
+        AddNode(202, "Freezer A", -10, -40, 200, "WTR")
+        AddNode(203, "Freezer A", 1, -1, 200, "WTR", "BINARY-O/C")
+        Dim Service As HostedService = HostedService.Idle()
+        AddWTRReading(200, T0, 12, 5, 0, 1, -20)
+        Service.Tick()
+        Dim Sent As String = HostedService.Kept("web/sent.log")
+        Assert.Contains("North Site(200)" & vbLf & "ALARM: Node Freezer A-Lowstage Current" & vbLf & "12 C Exceeds Upper limit of 10.0", Sent)
+        Assert.DoesNotContain("DoorSwitch", Sent)
+        AddWTRReading(200, T0.AddMinutes(7), 5, 5, 0, 1, -20)
+        Service.Tick()
+        Assert.DoesNotContain("DoorSwitch", HostedService.Kept("web/sent.log"))
+        AddWTRReading(200, T0.AddMinutes(10), 5, 5, 0, 1, -20)
+        Service.Tick()
+        Assert.Contains("ALARM: Node Freezer A-DoorSwitch" & vbLf & "OPEN", HostedService.Kept("web/sent.log"))
+    End Sub
+
+    <Fact>
+    Public Sub Wtr2AndWtrUpsDevicesAlarmOnTheirChannels()
+        For i As Integer = 0 To 2
+            AddNode(300 + i, "Chiller", 40, 0, 300, "WTR2")
+            AddNode(310 + i, "UPS", 240, 0, 310, "WTRUPS")
+        Next
+        Dim Service As HostedService = HostedService.Idle()
+        AddWTRReading(300, T0, 0, 0, 20, 45, 25)
+        Service.Tick()
+        AddWTRReading(310, T0.AddSeconds(1), 250, 30, 1, 0, 0)
+        Service.Tick()
+        Dim Sent As String = HostedService.Kept("web/sent.log")
+        Assert.Contains("ALARM: Node Chiller-Outlet Temp" & vbLf & "45 C Exceeds Upper limit of 40.0", Sent)
+        Assert.Contains("ALARM: Node UPS-Voltage" & vbLf & "250 C Exceeds Upper limit of 240.0", Sent)
+        Assert.DoesNotContain("Inlet Temp", Sent)
+    End Sub
+
+    <Fact>
+    Public Sub NoRecipientsSendNothing()
+        Exec("DELETE FROM SMSRecipients")
+        AddNode(12, "Cold room", 8, 2)
+        Dim Service As HostedService = HostedService.Idle()
+        AddReading(12, 9, T0)
+        Service.Tick()
+        Assert.True(New NodeInfoClass().UCL_Tripped(12))
+        Assert.Empty(HostedService.Mails())
+        Assert.Equal("", HostedService.Kept("web/sent.log"))
+    End Sub
+
+    <Fact>
+    Public Sub GatewayRefusalIsLoggedAndTheMailStillGoes()
+        AddNode(12, "Cold room", 8, 2)
+        Dim Service As HostedService = HostedService.Idle()
+        Dim Url As String = SelriVio.My.MySettings.Default.SelriVio_net_pmgateway_TxTNotifyServiceService
+        Using Gateway As New HttpListener
+            Gateway.Prefixes.Add("http://127.0.0.1:8095/")
+            Gateway.Start()
+            Dim Answering As Task = Task.Run(
+                Sub()
+                    For i As Integer = 1 To 2
+                        Dim Context As HttpListenerContext = Gateway.GetContext()
+                        Dim Reply() As Byte = Text.Encoding.UTF8.GetBytes(
+                            "<soap:Envelope xmlns:soap=""http://schemas.xmlsoap.org/soap/envelope/"" xmlns:xsi=""http://www.w3.org/2001/XMLSchema-instance"" xmlns:xsd=""http://www.w3.org/2001/XMLSchema""><soap:Body soap:encodingStyle=""http://schemas.xmlsoap.org/soap/encoding/"">" &
+                            "<sendSMSResponse><sendSMSReturn xsi:type=""r:Reply"" xmlns:r=""urn:bean.notify.soap.primemessage.com""><returnCode xsi:type=""xsd:int"">7</returnCode><message xsi:type=""xsd:string"">Unknown nickname</message></sendSMSReturn></sendSMSResponse></soap:Body></soap:Envelope>")
+                        Context.Response.ContentType = "text/xml; charset=utf-8"
+                        Context.Response.OutputStream.Write(Reply, 0, Reply.Length)
+                        Context.Response.Close()
+                    Next
+                End Sub)
+            SelriVio.My.MySettings.Default("SelriVio_net_pmgateway_TxTNotifyServiceService") = "http://127.0.0.1:8095/TxTNotifyService"
+            Try
+                AddReading(12, 9, T0)
+                Service.Tick()
+            Finally
+                SelriVio.My.MySettings.Default("SelriVio_net_pmgateway_TxTNotifyServiceService") = Url
+            End Try
+            Assert.True(Answering.Wait(10000))
+        End Using
+        Assert.Contains("Error in Write_SMS result.returnCode=7;Unknown nickname", LogText())
+        Assert.Equal(2, HostedService.Mails().Length)
+    End Sub
+
+End Class
