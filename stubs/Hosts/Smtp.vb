@@ -8,15 +8,7 @@ Imports System.Threading
 Module Smtp
 
     Public Sub Serve(ByVal Port As Integer, ByVal Run As String)
-        Dim Listener As New TcpListener(IPAddress.Loopback, Port)
-        Listener.Start()
-        Console.WriteLine("SMTP stand-in on 127.0.0.1:" & Port)
-        Do
-            Dim Client As TcpClient = Listener.AcceptTcpClient()
-            Dim Session As New Thread(Sub() Talk(Client, Run))
-            Session.IsBackground = True
-            Session.Start()
-        Loop
+        Listen(Port, "SMTP", Sub(Client) Talk(Client, Run))
     End Sub
 
     Private Sub Talk(ByVal Client As TcpClient, ByVal Run As String)

@@ -15,15 +15,7 @@ Module Web
     Private Const SOAP As String = "http://schemas.xmlsoap.org/soap/envelope/"
 
     Public Sub Serve(ByVal Port As Integer, ByVal Run As String)
-        Dim Listener As New TcpListener(IPAddress.Loopback, Port)
-        Listener.Start()
-        Console.WriteLine("Web stand-in on 127.0.0.1:" & Port)
-        Do
-            Dim Client As TcpClient = Listener.AcceptTcpClient()
-            Dim Session As New Thread(Sub() Talk(Client, Run))
-            Session.IsBackground = True
-            Session.Start()
-        Loop
+        Listen(Port, "Web", Sub(Client) Talk(Client, Run))
     End Sub
 
     Private Function ReadLine(ByVal Stream As Stream) As String

@@ -24,4 +24,19 @@ Public Class ServiceTests
         Assert.Equal(Ticked, TickCount())
     End Sub
 
+    ''' <summary>
+    ''' Mono's installutil, as README says; it prints nothing for an assembly with no installer.
+    ''' </summary>
+    <Fact>
+    Public Sub InstallRunsTheProjectInstaller()
+        Dim Start As New ProcessStartInfo("mono", "/usr/lib/mono/4.5/installutil.exe SelriVio.exe") With {
+            .WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, .UseShellExecute = False, .RedirectStandardOutput = True}
+        Using Install As Process = Process.Start(Start)
+            Dim Output As String = Install.StandardOutput.ReadToEnd()
+            Install.WaitForExit()
+            Assert.Equal(0, Install.ExitCode)
+            Assert.Contains("OnCommitted", Output)
+        End Using
+    End Sub
+
 End Class
