@@ -101,11 +101,10 @@ Public Class AlarmProcessorClass
                             .Excursion_Counter(MaxNodeID) = 0
                         End If
                     Else
-                        _notiStr = ""
                         _logData.Log("NodeID=" & MaxNodeID & ";Reading=" & value, MODULE_NAME, TextLogger.clsLog._logLevelType.log)
                         ' This branch is reached for in-range readings, for a direction already
                         ' tripped and for nodes with SMS disabled. Each of these restarts the
-                        ' count at zero.
+                        ' count at zero, and keeps the message an earlier node built.
                         .Excursion_Counter(MaxNodeID) = 0
                     End If
                     If (NodeInfo.DeviceID(MaxNodeID) = NodeInfo.DeviceID(MaxNodeID + 1)) Then
@@ -123,8 +122,7 @@ Public Class AlarmProcessorClass
 
             End With
 
-            ' Sent once, after the walk. _notiStr is reassigned on every pass, so the message sent
-            ' is the one left by the last node examined.
+            ' Sent once, after the walk: the message of the last node that alarmed.
             SendNotification(_notiStr.ToString, SMSInterface, SiteSettings)
 
         Catch ex As Exception
@@ -337,9 +335,8 @@ Public Class AlarmProcessorClass
                     tmpSiteID = SiteSettings.SiteName & "(" & NodeID & ")"
                     If (value >= .UCL(MaxNodeID)) And (.UCL_Tripped(MaxNodeID) = False) And (.SMS_Enabled(MaxNodeID)) Then
                         _logData.Log("Reading >= .UCL(NodeID)=true", MODULE_NAME, TextLogger.clsLog._logLevelType.debug)
-                        ' Contains is case-sensitive, so this test needs both "BINARY" and
-                        ' "Binary-O/O" in the detail. Such nodes never raise an upper-limit alarm.
-                        If ((nodeDetail.Contains("BINARY")) And NodeInfo.NodeDetail(MaxNodeID).Contains("Binary-O/O")) Then
+                        ' A BINARY-O/O (power) channel never raises an upper-limit alarm.
+                        If ((nodeDetail.Contains("BINARY")) And NodeInfo.NodeDetail(MaxNodeID).Contains("BINARY-O/O")) Then
                             .Excursion_Counter(MaxNodeID) = 0
                             ' Jumping past the send loses nothing, because nothing has been
                             ' appended to the buffer in this pass. The counter is cleared, so a
@@ -406,14 +403,14 @@ Public Class AlarmProcessorClass
                         _logData.Log("Reading <= .LCL(NodeID)=true", MODULE_NAME, TextLogger.clsLog._logLevelType.debug)
                         .Excursion_Counter(MaxNodeID) += 1
                         ' On the lower side, binary channels are skipped unless the detail
-                        ' contains "Binary-O/O". Those that pass are reported under the "-Power"
+                        ' contains "BINARY-O/O". Those that pass are reported under the "-Power"
                         ' label.
-                        If ((nodeDetail.Contains("BINARY") And (Not NodeInfo.NodeDetail(MaxNodeID).Contains("Binary-O/O")))) Then
+                        If ((nodeDetail.Contains("BINARY") And (Not NodeInfo.NodeDetail(MaxNodeID).Contains("BINARY-O/O")))) Then
                             .Excursion_Counter(MaxNodeID) = 0
                             GoTo SkipToNext
                         End If
 
-                        If (NodeInfo.NodeDetail(MaxNodeID).Contains("Binary-O/O")) Then
+                        If (NodeInfo.NodeDetail(MaxNodeID).Contains("BINARY-O/O")) Then
                             RealNodeID = .Description(NodeID) & "-Power"
                         End If
 

@@ -70,6 +70,37 @@ Public Class AlarmTests
     End Sub
 
     <Fact>
+    Public Sub ChannelAlarmOfADeviceIsSentWhenALaterChannelIsInRange()
+        AddNode(20, "Tank", 8, 2, 20)
+        AddNode(21, "Tank inlet", 8, 2, 20)
+        Dim Service As HostedService = HostedService.Idle()
+        AddReading(20, 9, T0)
+        AddReading(21, 5, T0)
+        Service.Tick()
+        Assert.Contains("ALARM: Node 20 Tank" & vbLf & "9.0C exceeds upper limit of 8.0", HostedService.Kept("web/sent.log"))
+    End Sub
+
+    ''' <summary>
+    ''' A freezer whose fourth channel watches power (BINARY-O/O) alarms when power goes off only.
+    ''' </summary>
+    <Fact>
+    Public Sub FreezerPowerChannelAlarmsOnPowerOff()
+        AddNode(220, "Freezer B", 10, -1, 220, "WTR")
+        AddNode(221, "Freezer B", 10, -1, 220, "WTR")
+        AddNode(222, "Freezer B", -10, -40, 220, "WTR")
+        AddNode(223, "Freezer B", 1, 0, 220, "WTR", "BINARY-O/O")
+        Dim Service As HostedService = HostedService.Idle()
+        AddWTRReading(220, T0, 5, 5, 0, 1, -20)
+        Service.Tick()
+        AddWTRReading(220, T0.AddMinutes(20), 5, 5, 0, 1, -20)
+        Service.Tick()
+        Assert.Equal("", HostedService.Kept("web/sent.log"))
+        AddWTRReading(220, T0.AddMinutes(21), 5, 5, 0, 0, -20)
+        Service.Tick()
+        Assert.Contains("North Site(220)" & vbLf & "ALARM: Freezer B-Power" & vbLf & "OFF", HostedService.Kept("web/sent.log"))
+    End Sub
+
+    <Fact>
     Public Sub Wtr2AndWtrUpsDevicesAlarmOnTheirChannels()
         For i As Integer = 0 To 2
             AddNode(300 + i, "Chiller", 40, 0, 300, "WTR2")
