@@ -134,6 +134,7 @@ Public Class AlarmTests
         AddNode(12, "Cold room", 8, 2)
         Dim Service As HostedService = HostedService.Idle()
         Dim Url As String = SelriVio.My.MySettings.Default.SelriVio_net_pmgateway_TxTNotifyServiceService
+        Dim Logged As Integer = LogText().Length
         Using Gateway As New HttpListener
             Gateway.Prefixes.Add("http://127.0.0.1:8095/")
             Gateway.Start()
@@ -158,7 +159,7 @@ Public Class AlarmTests
             End Try
             Assert.True(Answering.Wait(10000))
         End Using
-        Assert.Contains("Error in Write_SMS result.returnCode=7;Unknown nickname", LogText())
+        Assert.Contains("Error in Write_SMS result.returnCode=7;Unknown nickname", LogText().Substring(Logged))
         Assert.Equal(2, HostedService.Mails().Length)
     End Sub
 

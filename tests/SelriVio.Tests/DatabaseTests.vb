@@ -80,6 +80,7 @@ Public Class DatabaseTests
         AddReading(170, 9, Now)
         ' The stand-in's SQLite then leaves the views pointing at the missing table.
         Exec("PRAGMA legacy_alter_table = ON")
+        Dim Logged As Integer = LogText().Length
         Exec("ALTER TABLE Readings RENAME TO Readings_Away")
         Try
             Dim UCLStatus As Boolean = False, LCLStatus As Boolean = True
@@ -87,7 +88,7 @@ Public Class DatabaseTests
             NodeInfo.GetNodeStatus(170, UCLStatus, LCLStatus)
             Assert.False(UCLStatus)
             Assert.True(LCLStatus)
-            Assert.Contains("[loglevel_error] NodeInfoClass: ", LogText())
+            Assert.Contains("[loglevel_error] NodeInfoClass: ", LogText().Substring(Logged))
         Finally
             Exec("ALTER TABLE Readings_Away RENAME TO Readings")
         End Try

@@ -1,14 +1,10 @@
-Imports System.IO
 Imports System.Threading
 Imports Xunit
 
 Public Class ServiceTests
 
     Private Shared Function TickCount() As Integer
-        Dim LogFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SelriVio.log")
-        Using Reader As New StreamReader(New FileStream(LogFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-            Return Split(Reader.ReadToEnd(), "Enter OnTimedEvent()").Length - 1
-        End Using
+        Return Split(LogText(), "Enter OnTimedEvent()").Length - 1
     End Function
 
     <Fact>
