@@ -1,9 +1,7 @@
 ' Stand-in for the site's mail server: plain SMTP on 127.0.0.1; each message is stored whole
 ' (envelope sender and recipients, then the message with its subject and body) in RUN/mail.
 Imports System.IO
-Imports System.Net
 Imports System.Net.Sockets
-Imports System.Threading
 
 Module Smtp
 

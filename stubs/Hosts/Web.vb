@@ -4,10 +4,8 @@
 ' commands queued for a site, one a line in RUN/web/commands/SITEID, are handed out by
 ' GetSMSCommand ";"-separated and then removed.
 Imports System.IO
-Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
-Imports System.Threading
 Imports System.Xml
 
 Module Web
