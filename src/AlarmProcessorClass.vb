@@ -64,13 +64,13 @@ Public Class AlarmProcessorClass
                                 ' "#,##0.0" rounds to one decimal and adds group separators.
                                 ' Example: 1234.56 becomes "1,234.6", with separators following
                                 ' the current culture.
-                                _notiStr = _
+                                _notiStr &= If(_notiStr = "", "", vbCrLf) & _
                                     "ALARM: Node " & Format(MaxNodeID, "#,##0") & " " & .Description(MaxNodeID) & vbCrLf & _
                                     tmpStr & _
                                     .Units(MaxNodeID) & " exceeds/equal upper limit of " & Format(.UCL(MaxNodeID), "#,##0.0")
 
                             Else
-                                _notiStr = _
+                                _notiStr &= If(_notiStr = "", "", vbCrLf) & _
                                     "ALARM: Node " & Format(MaxNodeID, "#,##0") & " " & .Description(MaxNodeID) & vbCrLf & _
                                     Format(value, "#,##0.0") & .Units(MaxNodeID) & " exceeds upper limit of " & Format(.UCL(MaxNodeID), "#,##0.0")
                             End If
@@ -87,12 +87,12 @@ Public Class AlarmProcessorClass
                         If (.Excursion_Counter(MaxNodeID) >= .Excursion_Limit(MaxNodeID)) Then
                             If (Not nodeDetail Is Nothing) AndAlso (nodeDetail.Contains("BINARY")) Then
                                 tmpStr = GetBinaryReading(MaxNodeID, value, nodeDetail)
-                                _notiStr = _
+                                _notiStr &= If(_notiStr = "", "", vbCrLf) & _
                                     "ALARM: Node " & Format(MaxNodeID, "#,##0") & " " & .Description(MaxNodeID) & vbCrLf & _
                                     tmpStr & _
                                     .Units(MaxNodeID) & " is below/equal lower limit of " & Format(.LCL(MaxNodeID), "#,##0.0")
                             Else
-                                _notiStr = _
+                                _notiStr &= If(_notiStr = "", "", vbCrLf) & _
                                     "ALARM: Node " & Format(MaxNodeID, "#,##0") & " " & .Description(MaxNodeID) & vbCrLf & _
                                     Format(value, "#,##0.0") & .Units(MaxNodeID) & " is below lower limit of " & Format(.LCL(MaxNodeID), "#,##0.0")
                             End If
@@ -122,7 +122,7 @@ Public Class AlarmProcessorClass
 
             End With
 
-            ' Sent once, after the walk: the message of the last node that alarmed.
+            ' Sent once, after the walk: the alarms of every node that alarmed, one after another.
             SendNotification(_notiStr.ToString, SMSInterface, SiteSettings)
 
         Catch ex As Exception
@@ -180,16 +180,16 @@ Public Class AlarmProcessorClass
                     regKey.Close()
                 End If
 
-                ' The battery test comes first. While the battery is low, the reading itself is
-                ' not compared with UCL or LCL.
-                If (batt_status < regBatteryVoltageLimit) And (.SMS_Enabled(MaxNodeID)) Then
+                ' The battery test comes first. While the battery is low and its alarm not yet
+                ' tripped, the reading itself is not compared with UCL or LCL.
+                If (batt_status < regBatteryVoltageLimit) And (.Battery_Tripped(MaxNodeID) = False) And (.SMS_Enabled(MaxNodeID)) Then
                     .Excursion_Counter(MaxNodeID) += 1
                     _logData.Log(".Excursion_Counter(NodeID)=" & .Excursion_Counter(MaxNodeID), MODULE_NAME, TextLogger.clsLog._logLevelType.debug)
                     If (.Excursion_Counter(MaxNodeID) >= .Excursion_Limit(MaxNodeID)) Then
 
                         _notiStr = _
                             "ALARM: Node " & Format(MaxNodeID, "#,##0") & " " & .Description(MaxNodeID) & vbCrLf & _
-                            "BatteryStatus =" & batt_status & " is below BatteryVoltageTripLimit(" & regBatteryVoltageLimit & ") limit of " & Format(.UCL(MaxNodeID), "#,##0.0")
+                            "BatteryStatus =" & batt_status & " is below BatteryVoltageTripLimit(" & regBatteryVoltageLimit & ") limit of " & Format(regBatteryVoltageLimit, "#,##0.0")
                         .Battery_Tripped(MaxNodeID) = True
                         .Excursion_Counter(MaxNodeID) = 0
 
@@ -238,6 +238,7 @@ Public Class AlarmProcessorClass
                 Else
                     _notiStr = ""
                     _logData.Log("NodeID=" & MaxNodeID & ";Reading=" & value, MODULE_NAME, TextLogger.clsLog._logLevelType.log)
+                    .Excursion_Counter(MaxNodeID) = 0
 
                 End If
             End With
@@ -443,6 +444,7 @@ Public Class AlarmProcessorClass
                     Else
                         _notiStr.Append("")
                         _logData.Log("NodeID=" & MaxNodeID & ";Reading=" & value, MODULE_NAME, TextLogger.clsLog._logLevelType.log)
+                        .Excursion_Counter(MaxNodeID) = 0
                     End If
 
                     SendNotification(_notiStr.ToString, SMSInterface, SiteSettings)
@@ -589,6 +591,7 @@ SkipToNext:
                     Else
                         _notiStr.Append("")
                         _logData.Log("NodeID=" & MaxNodeID & ";Reading=" & value, MODULE_NAME, TextLogger.clsLog._logLevelType.log)
+                        .Excursion_Counter(MaxNodeID) = 0
                     End If
 
                     SendNotification(_notiStr.ToString, SMSInterface, SiteSettings)
@@ -728,6 +731,7 @@ SkipToNext:
                     Else
                         _notiStr.Append("")
                         _logData.Log("NodeID=" & MaxNodeID & ";Reading=" & value, MODULE_NAME, TextLogger.clsLog._logLevelType.log)
+                        .Excursion_Counter(MaxNodeID) = 0
                     End If
 
                     SendNotification(_notiStr.ToString, SMSInterface, SiteSettings)

@@ -70,14 +70,60 @@ Public Class AlarmTests
     End Sub
 
     <Fact>
-    Public Sub ChannelAlarmOfADeviceIsSentWhenALaterChannelIsInRange()
+    Public Sub EveryChannelAlarmOfADeviceIsSentWhateverTheChannelsAfterIt()
         AddNode(20, "Tank", 8, 2, 20)
         AddNode(21, "Tank inlet", 8, 2, 20)
+        AddNode(22, "Tank outlet", 8, 2, 20)
         Dim Service As HostedService = HostedService.Idle()
         AddReading(20, 9, T0)
         AddReading(21, 5, T0)
+        AddReading(22, 1, T0)
         Service.Tick()
-        Assert.Contains("ALARM: Node 20 Tank" & vbLf & "9.0C exceeds upper limit of 8.0", HostedService.Kept("web/sent.log"))
+        Dim Sent As String = HostedService.Kept("web/sent.log")
+        Assert.Contains("ALARM: Node 20 Tank" & vbLf & "9.0C exceeds upper limit of 8.0", Sent)
+        Assert.Contains("ALARM: Node 22 Tank outlet" & vbLf & "1.0C is below lower limit of 2.0", Sent)
+    End Sub
+
+    ''' <summary>
+    ''' With an Excursion_Limit of 2, in, out, in and out again is no alarm, on every kind of device.
+    ''' </summary>
+    <Fact>
+    Public Sub ExcursionsInterruptedByAnInRangeReadingDoNotAddUp()
+        AddNode(40, "Wifi probe", 8, 2, DeviceType:="WGRWIFI", Excursion_Limit:=2)
+        For i As Integer = 0 To 2
+            AddNode(300 + i, "Chiller", 40, 0, 300, "WTR2", Excursion_Limit:=2)
+            AddNode(310 + i, "UPS", 240, 0, 310, "WTRUPS", Excursion_Limit:=2)
+        Next
+        Dim Service As HostedService = HostedService.Idle()
+        For Minute As Integer = 0 To 3
+            Dim Moment As Date = T0.AddMinutes(Minute)
+            Dim Out As Boolean = Minute Mod 2 = 1
+            AddReading(40, If(Out, 9, 5), Moment)
+            Exec("INSERT INTO WGRWIFINode_status_and_health (NodeID, BatteryStatus, [Timestamp]) VALUES (40, 80, @p0)", Stamp(Moment))
+            AddWTRReading(300, Moment, 0, 0, 20, If(Out, 45, 20), 5)
+            AddWTRReading(310, Moment.AddSeconds(1), If(Out, 250, 230), 30, 1, 0, 0)
+            Service.Tick()
+        Next
+        Assert.Equal("", HostedService.Kept("web/sent.log"))
+    End Sub
+
+    ''' <summary>
+    ''' The door open time counts from the door's latest opening.
+    ''' </summary>
+    <Fact>
+    Public Sub FreezerDoorOpenTimeStartsAgainWhenTheDoorOpensAgain()
+        AddNode(200, "Freezer A", 10, -1, 200, "WTR")
+        AddNode(201, "Freezer A", 10, -1, 200, "WTR")
+        AddNode(202, "Freezer A", -10, -40, 200, "WTR")
+        AddNode(203, "Freezer A", 1, -1, 200, "WTR", "BINARY-O/C")
+        Dim Service As HostedService = HostedService.Idle()
+        AddWTRReading(200, T0, 5, 5, 0, 1, -20)
+        Service.Tick()
+        AddWTRReading(200, T0.AddMinutes(3), 5, 5, 0, 0, -20)
+        Service.Tick()
+        AddWTRReading(200, T0.AddMinutes(12), 5, 5, 0, 1, -20)
+        Service.Tick()
+        Assert.Equal("", HostedService.Kept("web/sent.log"))
     End Sub
 
     ''' <summary>
