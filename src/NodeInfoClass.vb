@@ -49,14 +49,14 @@ Public Class NodeInfoClass
 
     ''' <summary>
     ''' TSCounter lives only in memory and is never written to the database. Setting it on an
-    ''' inactive node does nothing.
+    ''' inactive node does nothing, and reading it gives the empty date.
     ''' </summary>
     Default Public Property TSCounter(ByVal NodeID As Integer) As Date
        Get
             If (Nodes(NodeID).NodeActive) Then
                 Return Nodes(NodeID).TSCounter
             Else
-                Return "Inactive Node"
+                Return Nothing
             End If
         End Get
         Set(ByVal Value As Date)
@@ -509,7 +509,7 @@ Public Class NodeInfoClass
         If (ReadingTS = "") Then
             sqlquery = "SELECT TOP 1 Convert(varchar, [timestamp],21) as ts, NodeID FROM Readings ORDER BY [Timestamp] DESC"
         Else
-            sqlquery = "SELECT Top 1 Convert(varchar, [timestamp],21) as ts, NodeID FROM Readings WHERE ([TimeStamp] > @ts)"
+            sqlquery = "SELECT Top 1 Convert(varchar, [timestamp],21) as ts, NodeID FROM Readings WHERE ([TimeStamp] > @ts) ORDER BY [Timestamp]"
         End If
 
         Try
@@ -550,7 +550,7 @@ Public Class NodeInfoClass
         If (ReadingTS = "") Then
             sqlquery = "SELECT TOP 1 Convert(varchar, [timestamp],21) as ts, NodeID FROM WTRReadings ORDER BY [Timestamp] DESC"
         Else
-            sqlquery = "SELECT Top 1 Convert(varchar, [timestamp],21) as ts, NodeID FROM WTRReadings WHERE ([TimeStamp] > @ts)"
+            sqlquery = "SELECT Top 1 Convert(varchar, [timestamp],21) as ts, NodeID FROM WTRReadings WHERE ([TimeStamp] > @ts) ORDER BY [Timestamp]"
         End If
 
         Try
@@ -826,17 +826,17 @@ Public Class NodeInfoClass
 
     End Sub
     ''' <summary>
-    ''' NodeID 0 loads every row; any other value loads only that row.
+    ''' NodeID 0 loads every row and the channel counts; any other value loads only that row.
     ''' </summary>
     Public Sub Initialize(Optional ByVal NodeID As Integer = 0)
         _logData.Log("enter Initialize()", MODULE_NAME)
 
         Dim I As Integer = 0
         Dim sqlquery As String
-        ' Once any read has succeeded, every later call returns here without touching the
-        ' database, whatever NodeID is passed. Only UpdateNodeSetting_Tripped and
-        ' UpdateNodeSetting_SMS clear the flag. A failed read leaves it False, so the next call
-        ' tries again.
+        ' Once a read of every row has succeeded, every later call returns here without touching
+        ' the database, whatever NodeID is passed. Only UpdateNodeSetting_Tripped and
+        ' UpdateNodeSetting_SMS clear the flag. A failed or single-node read leaves it False, so
+        ' the next call reads again.
         If (ReadDB) Then
             Exit Sub
         End If
@@ -853,9 +853,8 @@ Public Class NodeInfoClass
 
                 Dim sqlcmd As New SqlCommand(sqlquery, sqlconn)
                 Dim reader As SqlDataReader = sqlcmd.ExecuteReader()
-                ' The counts are rebuilt only from the rows of this query, so after a single-node
-                ' read they hold just that node's device.
-                ChannelList.Clear() 'clear channel list
+                ' The counts are rebuilt only by a read of every row; a single-node read keeps them.
+                If (NodeID = 0) Then ChannelList.Clear() 'clear channel list
                 While reader.Read
                     ' NodeID is used directly as the array index, so it must lie in 0 to 4000. A
                     ' larger value throws, is logged below, leaves the remaining rows unread, and
@@ -912,10 +911,12 @@ Public Class NodeInfoClass
                         nodeid3 = reader(11)
                     End If
 
-                    If (ChannelList.Count > 0 AndAlso ChannelList.ContainsKey(nodeid3)) Then
-                        ChannelList.Item(nodeid3) = ChannelList.Item(nodeid3) + 1
-                    Else
-                        ChannelList.Add(nodeid3, 1)
+                    If (NodeID = 0) Then
+                        If (ChannelList.Count > 0 AndAlso ChannelList.ContainsKey(nodeid3)) Then
+                            ChannelList.Item(nodeid3) = ChannelList.Item(nodeid3) + 1
+                        Else
+                            ChannelList.Add(nodeid3, 1)
+                        End If
                     End If
 
                     If (reader(15) Is DBNull.Value) Then
@@ -924,10 +925,9 @@ Public Class NodeInfoClass
                         Nodes(NodeID2).DeviceDetail = reader(15)
                     End If
                 End While
-                ' This is set even when no rows came back, and also after a single-node read. A
-                ' following Initialize(0) is then skipped, and the other nodes keep whatever they
-                ' held before.
-                ReadDB = True
+                ' This is set even when no rows came back, but not after a single-node read, so a
+                ' following Initialize(0) still reloads the other nodes.
+                ReadDB = (NodeID = 0)
                 sqlconn.Close()
             End Using
 

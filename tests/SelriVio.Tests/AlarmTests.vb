@@ -127,6 +127,29 @@ Public Class AlarmTests
     End Sub
 
     ''' <summary>
+    ''' Readings stored between two ticks in another order than their timestamps'.
+    ''' </summary>
+    <Fact>
+    Public Sub ReadingsStoredOutOfOrderAreAllChecked()
+        AddNode(12, "Cold room", 8, 2)
+        For i As Integer = 0 To 2
+            AddNode(300 + i, "Chiller", 40, 0, 300, "WTR2")
+        Next
+        Dim Service As HostedService = HostedService.Idle()
+        AddReading(12, 5, T0)
+        AddWTRReading(300, T0, 0, 0, 20, 20, 5)
+        Service.Tick()
+        AddReading(12, 5, T0.AddMinutes(2))
+        AddReading(12, 9, T0.AddMinutes(1))
+        AddWTRReading(300, T0.AddMinutes(2), 0, 0, 20, 20, 5)
+        AddWTRReading(300, T0.AddMinutes(1), 0, 0, 20, 45, 5)
+        Service.Tick()
+        Dim Sent As String = HostedService.Kept("web/sent.log")
+        Assert.Contains("ALARM: Node 12 Cold room", Sent)
+        Assert.Contains("ALARM: Node Chiller-Outlet Temp", Sent)
+    End Sub
+
+    ''' <summary>
     ''' A freezer whose fourth channel watches power (BINARY-O/O) alarms when power goes off only.
     ''' </summary>
     <Fact>

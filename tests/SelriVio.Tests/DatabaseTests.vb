@@ -19,6 +19,7 @@ Public Class DatabaseTests
         Assert.StartsWith("TALVITRA - Cold room:" & vbNewLine & "5.5C, ", NodeInfo.GetReadings(101, 0))
         Assert.StartsWith("TALVITRA - Cold room:" & vbNewLine & "4.6C, ", NodeInfo.GetReadings(101, 2))
         Assert.Equal("TALVITRA - Inactive Node:" & vbNewLine & "No data available", NodeInfo.GetReadings(102, 0))
+        Assert.Equal(Date.MinValue, NodeInfo.TSCounter(102))
     End Sub
 
     <Fact>
@@ -72,6 +73,10 @@ Public Class DatabaseTests
         Assert.Equal(3, NodeInfo.GetChannelCountForNode(7000))
         Assert.Equal(1, NodeInfo.GetChannelCountForNode(160))
         Assert.Equal(0, NodeInfo.GetChannelCountForNode(150))
+        ' A trip flag written, then one node read again.
+        NodeInfo.UCL_Tripped(160) = True
+        Assert.Equal("C", NodeInfo.Units(160))
+        Assert.Equal(3, NodeInfo.GetChannelCountForNode(7000))
     End Sub
 
     <Fact>
