@@ -238,7 +238,8 @@ Public Class SMSInterfaceClass
 
     ''' <summary>
     ''' If the registry key is missing, OpenSubKey returns Nothing and the outer catch logs the
-    ''' error, so nothing is sent. A missing or empty value falls back to the default code.
+    ''' error, so nothing is sent. A missing or empty value falls back to the default code. The
+    ''' gateway's user name and password are the key's SMS_Username and SMS_Password.
     ''' </summary>
     Public Sub Write_WEBSMS(ByVal Msg As String, ByVal destination_phonenum As String, Optional ByVal Destination_Email As String = "")
         _logData.Log("Enter Write_WEBSMS() for " & destination_phonenum, MODULE_NAME, clsLog._logLevelType.enmDebug)
@@ -254,8 +255,8 @@ Public Class SMSInterfaceClass
             SMS_CodeRegKey.Close()
 
             Dim ws As New net.pmgateway.TxTNotifyServiceServiceWse
-            ws.Username = "gatewayuser"
-            ws.Password = "YOUR_PASSWORD"
+            ws.Username = Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Cypress", "SMS_Username", "")
+            ws.Password = Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Cypress", "SMS_Password", "")
             Dim result As net.pmgateway.Reply = Nothing
             ' The SMS and email sends each have their own Try, so a failed SMS still lets the
             ' email go out.

@@ -1,8 +1,8 @@
 ' Stand-in for the web SMS gateway (TxTNotifyService: RPC/encoded SOAP sendSMS and sendEmail) and
 ' the TALVITRA web service (GetSMSCommand), on one HTTP port of 127.0.0.1 that also takes requests
-' made to it as an HTTP proxy. Each SMS or e-mail sent is appended to RUN/web/sent.log; the
-' commands queued for a site, one a line in RUN/web/commands/SITEID, are handed out by
-' GetSMSCommand ";"-separated and then removed.
+' made to it as an HTTP proxy. Each SMS or e-mail sent is appended to RUN/web/sent.log with the
+' user name it came with; the commands queued for a site, one a line in RUN/web/commands/SITEID,
+' are handed out by GetSMSCommand ";"-separated and then removed.
 Imports System.IO
 Imports System.Net.Sockets
 Imports System.Text
@@ -112,7 +112,7 @@ Module Web
                     Code = 401
                     Message = "Username and Password header elements are required"
                 Else
-                    Record(Run, Path.Combine("web", "sent.log"), Now.ToString("yyyy-MM-dd HH:mm:ss") & " " & Operation.LocalName &
+                    Record(Run, Path.Combine("web", "sent.log"), Now.ToString("yyyy-MM-dd HH:mm:ss") & " user=" & User & " " & Operation.LocalName &
                         " nickname=" & Part("nickname") & " destination=" & Part("destination") & " subject=" & Part("subject") & vbLf & Part("message") & vbLf & "." & vbLf)
                 End If
                 Return Wrap("<" & Operation.LocalName & "Response><" & Operation.LocalName & "Return xsi:type=""r:Reply"" xmlns:r=""urn:bean.notify.soap.primemessage.com"">" &

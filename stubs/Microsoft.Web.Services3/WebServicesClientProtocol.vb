@@ -1,6 +1,7 @@
 ' Stand-in for the WSE 3.0 client (Microsoft.Web.Services3), which no package registry serves: a
 ' SoapHttpClientProtocol that builds the pipeline named by the proxy class's IPipelineProvider
-' attribute and runs its output filters over each outgoing SOAP envelope before it is sent.
+' attribute and runs its output filters over each outgoing SOAP envelope, which carries the
+' request's context, before it is sent.
 Imports System.IO
 Imports System.Web.Services.Protocols
 Imports System.Xml
@@ -26,7 +27,7 @@ Namespace Microsoft.Web.Services3
             Next
             If Provider Is Nothing Then Return MyBase.GetWriterForMessage(message, bufferSize)
             Dim Filters As Pipeline = Provider.CreateClientPipeline(New PipelineCreationContext())
-            Return XmlWriter.Create(New FilterStream(message.Stream, Filters))
+            Return XmlWriter.Create(New FilterStream(message.Stream, Filters, Context))
         End Function
 
         ''' <summary>
@@ -38,15 +39,17 @@ Namespace Microsoft.Web.Services3
 
             Private ReadOnly Target As Stream
             Private ReadOnly Filters As Pipeline
+            Private ReadOnly Context As Hashtable
 
-            Public Sub New(ByVal Target As Stream, ByVal Filters As Pipeline)
+            Public Sub New(ByVal Target As Stream, ByVal Filters As Pipeline, ByVal Context As Hashtable)
                 Me.Target = Target
                 Me.Filters = Filters
+                Me.Context = Context
             End Sub
 
             Public Overrides Sub Flush()
                 If Length = 0 Then Return
-                Dim Envelope As New SoapEnvelope()
+                Dim Envelope As New SoapEnvelope() With {.Context = Context}
                 Try
                     Envelope.Load(New MemoryStream(ToArray()))
                 Catch ex As XmlException
@@ -72,6 +75,11 @@ Namespace Microsoft.Web.Services3
         Inherits XmlDocument
 
         Public Const SoapNamespace As String = "http://schemas.xmlsoap.org/soap/envelope/"
+
+        ''' <summary>
+        ''' The request's context: what the proxy put in its RequestSoapContext.
+        ''' </summary>
+        Public Property Context As Hashtable
 
         ''' <summary>
         ''' Returns the envelope's Header element, adding it before the Body when there is none.

@@ -1,5 +1,6 @@
 Imports System.Net
 Imports System.Threading.Tasks
+Imports Microsoft.Win32
 Imports Xunit
 
 ''' <summary>
@@ -147,6 +148,23 @@ Public Class AlarmTests
         Dim Sent As String = HostedService.Kept("web/sent.log")
         Assert.Contains("ALARM: Node 12 Cold room", Sent)
         Assert.Contains("ALARM: Node Chiller-Outlet Temp", Sent)
+    End Sub
+
+    <Fact>
+    Public Sub GatewayUserNameComesFromTheRegistry()
+        AddNode(12, "Cold room", 8, 2)
+        Dim Service As HostedService = HostedService.Idle()
+        Using Key As RegistryKey = Registry.LocalMachine.CreateSubKey("Software\Cypress")
+            Dim Configured As Object = Key.GetValue("SMS_Username")
+            Key.SetValue("SMS_Username", "northsite")
+            Try
+                AddReading(12, 9, T0)
+                Service.Tick()
+            Finally
+                Key.SetValue("SMS_Username", Configured)
+            End Try
+        End Using
+        Assert.Contains("user=northsite sendSMS nickname=SITECODE destination=+15550001", HostedService.Kept("web/sent.log"))
     End Sub
 
     ''' <summary>

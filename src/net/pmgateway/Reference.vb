@@ -55,7 +55,7 @@ Namespace net.pmgateway
         
         Public Property Username() As String
             Get
-                Return "smsclient"
+                Return CStr(MyBase.RequestSoapContext("TxTNotifyService_Username"))
             End Get
             Set(ByVal value As String)
                 MyBase.RequestSoapContext.Add("TxTNotifyService_Username", value)
@@ -64,7 +64,7 @@ Namespace net.pmgateway
         
         Public Property Password() As String
             Get
-                Return "YOUR_PASSWORD"
+                Return CStr(MyBase.RequestSoapContext("TxTNotifyService_Password"))
             End Get
             Set(ByVal value As String)
                 MyBase.RequestSoapContext.Add("TxTNotifyService_Password", value)
@@ -379,16 +379,16 @@ Namespace net.pmgateway
         Inherits SoapFilter
 
         ''' <summary>
-        ''' This runs on each outgoing envelope. It adds Username and Password as header elements in
-        ''' that order. CreateElement is called without a namespace, so the elements go out
-        ''' unqualified.
+        ''' This runs on each outgoing envelope. It adds the Username and Password that the proxy put
+        ''' in the request's context as header elements in that order. CreateElement is called
+        ''' without a namespace, so the elements go out unqualified.
         ''' </summary>
         Public Overrides Function ProcessMessage(ByVal envelope As SoapEnvelope) As SoapFilterResult
 
             Dim header As Xml.XmlElement = envelope.CreateHeader()
 
-            Dim Username = "smsclient"
-            Dim Password = "YOUR_PASSWORD"
+            Dim Username = CStr(envelope.Context("TxTNotifyService_Username"))
+            Dim Password = CStr(envelope.Context("TxTNotifyService_Password"))
 
             ' The request goes on only when both values are set; otherwise the pipeline is stopped
             ' and the call is not sent.
