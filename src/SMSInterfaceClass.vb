@@ -23,10 +23,10 @@ Public Class SMSInterfaceClass
         "AT+CMGL" & vbCr
 
     ''' <summary>
-    ''' Delete flag 1 removes every read message in the store and leaves unread ones.
+    ''' Followed by a message's index, deletes that one message from the store.
     ''' </summary>
     Const SMS_del_msg As String = _
-        "AT+CMGD=1,1" & vbCr
+        "AT+CMGD="
 
     Const MODULE_NAME As String = "SMSInterfaceClass"
 
@@ -62,8 +62,8 @@ Public Class SMSInterfaceClass
                 SerialPort.WriteLine(SMS_Memory_Location)
                 SerialPort.WriteLine(SMS_List_Msgs)
                 ' The loop has no exit of its own. A 250 ms gap raises TimeoutException, and the
-                ' catch is the normal way out. So the delete of read messages runs at the end of
-                ' every call.
+                ' catch is the normal way out. So the delete of the messages taken runs at the end
+                ' of every call.
                 SerialPort.ReadTimeout = 250
                 Dim sms() As String
                 While (1)
@@ -95,8 +95,12 @@ Public Class SMSInterfaceClass
 
             Catch
 
-                _logData.Log(SMS_del_msg, MODULE_NAME, clsLog._logLevelType.enmError)
-                SerialPort.WriteLine(SMS_del_msg)
+                ' Each message taken is deleted by the index in its header ("+CMGL: 3"), so one
+                ' listed but not taken stays in the store.
+                For i As Integer = 0 To SMSEntrcnt - 1
+                    _logData.Log(SMS_del_msg & Trim(Mid(SMSEntry(i).Header, 7)), MODULE_NAME, clsLog._logLevelType.enmError)
+                    SerialPort.WriteLine(SMS_del_msg & Trim(Mid(SMSEntry(i).Header, 7)) & vbCr)
+                Next
             End Try
         End Using
         MsgCount = SMSEntrcnt

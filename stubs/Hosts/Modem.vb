@@ -1,6 +1,6 @@
 ' Stand-in for the site's GSM modem: socat joins its standard input and output to a pty linked as
 ' COMPORT. It answers the AT commands the service sends: AT+CMGL lists the SMS queued in RUN/modem/
-' inbox (one "NUMBER TEXT" a line), AT+CMGD=1,1 deletes the ones listed, AT+CMGS="NUMBER" takes
+' inbox (one "NUMBER TEXT" a line), AT+CMGD=N deletes the one listed at N, AT+CMGS="NUMBER" takes
 ' the text up to Ctrl-Z and appends it to RUN/modem/sent.log; any other command answers OK.
 Imports System.IO
 Imports System.Text
@@ -16,7 +16,7 @@ Module Modem
         Directory.CreateDirectory(Path.GetDirectoryName(Inbox))
         Dim Line As New StringBuilder
         Dim SendTo As String = Nothing
-        Dim Listed As Integer = 0
+        Dim Listed() As String = {}
         Dim Say = Sub(Text As String)
                       Dim Bytes() As Byte = Encoding.ASCII.GetBytes(Text & vbCrLf)
                       Output.Write(Bytes, 0, Bytes.Length)
@@ -49,11 +49,16 @@ Module Modem
                     Say("+CMGL: " & (i + 1) & ",""REC UNREAD"",""" & Parts(0) & """,,""" & Now.ToString("yy/MM/dd,HH:mm:ss") & "+00""")
                     Say(If(Parts.Length > 1, Parts(1), ""))
                 Next
-                Listed = Messages.Length
+                Listed = Messages
                 Say("OK")
-            ElseIf Command.StartsWith("AT+CMGD=1,1", StringComparison.OrdinalIgnoreCase) Then
-                If File.Exists(Inbox) Then File.WriteAllLines(Inbox, File.ReadAllLines(Inbox).Where(Function(l) l.Trim() <> "").Skip(Listed))
-                Listed = 0
+            ElseIf Command.StartsWith("AT+CMGD=", StringComparison.OrdinalIgnoreCase) Then
+                Dim Index As Integer = CInt(Command.Substring(8))
+                If File.Exists(Inbox) AndAlso Index >= 1 AndAlso Index <= Listed.Length AndAlso Listed(Index - 1) IsNot Nothing Then
+                    Dim Kept As List(Of String) = File.ReadAllLines(Inbox).ToList()
+                    Kept.Remove(Listed(Index - 1))
+                    File.WriteAllLines(Inbox, Kept)
+                    Listed(Index - 1) = Nothing
+                End If
                 Say("OK")
             Else
                 Say("OK")

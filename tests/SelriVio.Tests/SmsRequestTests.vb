@@ -22,6 +22,20 @@ Public Class SmsRequestTests
         Assert.Equal("", HostedService.Kept("modem/inbox").Trim())
     End Sub
 
+    ''' <summary>
+    ''' A sender with a comma cuts the listing short: the messages not taken stay in the modem.
+    ''' </summary>
+    <Fact>
+    Public Sub ModemMessagesNotTakenAreKept()
+        Dim Service As HostedService = HostedService.Idle()
+        HostedService.Queue("modem/inbox", "+15550009 12")
+        HostedService.Queue("modem/inbox", "+1555,0010 12")
+        HostedService.Queue("modem/inbox", "+15550011 12")
+        Service.Tick()
+        Assert.Contains("to +15550009" & vbLf, HostedService.Kept("modem/sent.log"))
+        Assert.Equal("+1555,0010 12" & vbLf & "+15550011 12", HostedService.Kept("modem/inbox").Trim())
+    End Sub
+
     <Fact>
     Public Sub WebRequestIsAnsweredThroughTheGateway()
         Dim Service As HostedService = HostedService.Idle()
