@@ -131,8 +131,8 @@ Public Class SMSInterfaceClass
 
             ' The 1.5 s pause spaces out consecutive sends. It is skipped when the send throws.
             System.Threading.Thread.Sleep(1500)
-        Catch
-            _logData.Log("Error in Write_SMS", MODULE_NAME, clsLog._logLevelType.enmError)
+        Catch ex As Exception
+            _logData.Log("Error in Write_SMS:" & ex.Message, MODULE_NAME, clsLog._logLevelType.enmError)
 
         End Try
         _logData.Log("Exit Write_SMS()", MODULE_NAME, clsLog._logLevelType.enmDebug)
@@ -323,21 +323,23 @@ Public Class SMSInterfaceClass
             ' is sent.
             Dim Receiver As New System.Net.Mail.MailAddress(Email)
 
-            Dim MailMsg As New System.Net.Mail.MailMessage(Sender, Receiver)
+            Using MailMsg As New System.Net.Mail.MailMessage(Sender, Receiver)
 
-            MailMsg.Body = msg
-            MailMsg.Subject = SiteSettings.SiteName
+                MailMsg.Body = msg
+                MailMsg.Subject = SiteSettings.SiteName
 
-            Dim SmtpMail As New System.Net.Mail.SmtpClient(SiteSettings.SMTPServer, SiteSettings.SMTPPort)
+                Using SmtpMail As New System.Net.Mail.SmtpClient(SiteSettings.SMTPServer, SiteSettings.SMTPPort)
 
-            ' Credentials are set only when user, password and domain are all non-empty. Because
-            ' And evaluates all three operands, each access calls Initialize again.
-            If Not SiteSettings.SMTPUserID = "" And Not SiteSettings.SMTPUserPwd = "" And Not SiteSettings.SMTPDomain = "" Then
-                SmtpMail.UseDefaultCredentials = False
-                Dim BasicAuthenticationInfo As New System.Net.NetworkCredential(SiteSettings.SMTPUserID, SiteSettings.SMTPUserPwd, SiteSettings.SMTPDomain)
-                SmtpMail.Credentials = BasicAuthenticationInfo
-            End If
-            SmtpMail.Send(MailMsg)
+                    ' Credentials are set only when user, password and domain are all non-empty.
+                    ' Because And evaluates all three operands, each access calls Initialize again.
+                    If Not SiteSettings.SMTPUserID = "" And Not SiteSettings.SMTPUserPwd = "" And Not SiteSettings.SMTPDomain = "" Then
+                        SmtpMail.UseDefaultCredentials = False
+                        Dim BasicAuthenticationInfo As New System.Net.NetworkCredential(SiteSettings.SMTPUserID, SiteSettings.SMTPUserPwd, SiteSettings.SMTPDomain)
+                        SmtpMail.Credentials = BasicAuthenticationInfo
+                    End If
+                    SmtpMail.Send(MailMsg)
+                End Using
+            End Using
         Catch ex As Exception
             _logData.Log("Error:" & ex.Message, MODULE_NAME, clsLog._logLevelType.enmError)
 

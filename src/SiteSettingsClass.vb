@@ -115,6 +115,7 @@ Public Class SiteSettingsClass
         Try
 
             ComPortRead = Me.GetCOMPort()
+            Dim WMIPort As String = ComPortRead
             _logData.Log("AT COMPORT=" & ComPortRead, MODULE_NAME, clsLog._logLevelType.enmDebug)
 
 
@@ -177,8 +178,8 @@ Public Class SiteSettingsClass
 
             End If
             dr.Close()
-            ' Whatever WMI or the database gave, ComPort is COM7 once this line runs.
-            ComPortRead = "COM7"
+            ' The port found through WMI, or its fallback COM7, wins over the database's.
+            ComPortRead = WMIPort
             _logData.Log("AT COMPORT=" & ComPortRead, MODULE_NAME, clsLog._logLevelType.enmDebug)
 
 
@@ -253,9 +254,8 @@ Public Class SiteSettingsClass
 
             For Each manObj As System.Management.ManagementObject In PortsList
 
-                ' A device with no Name makes Contains throw, so the catch returns COM7 without
-                ' checking the remaining devices.
-                If CType(manObj("Name"), String).Contains("AT Command Port") Then
+                ' A device with no Name is passed over.
+                If InStr(manObj("Name"), "AT Command Port") > 0 Then
 
                     Dim startpos As Integer
                     startpos = InStr(manObj("Name"), "(COM")
