@@ -52,9 +52,7 @@ Public Class AlarmTests
     ''' </summary>
     <Fact>
     Public Sub FreezerChannelAlarmsAndDoorOnlyAfterDoorOpenTime()
-        AddNode(200, "Freezer A", 10, -1, 200, "WTR")
-        AddNode(201, "Freezer A", 10, -1, 200, "WTR")
-        AddNode(202, "Freezer A", -10, -40, 200, "WTR")
+        AddFreezer(200, "Freezer A")
         AddNode(203, "Freezer A", 1, -1, 200, "WTR", "BINARY-O/C")
         Dim Service As HostedService = HostedService.Idle()
         AddWTRReading(200, T0, 12, 5, 0, 1, -20)
@@ -113,9 +111,7 @@ Public Class AlarmTests
     ''' </summary>
     <Fact>
     Public Sub FreezerDoorOpenTimeStartsAgainWhenTheDoorOpensAgain()
-        AddNode(200, "Freezer A", 10, -1, 200, "WTR")
-        AddNode(201, "Freezer A", 10, -1, 200, "WTR")
-        AddNode(202, "Freezer A", -10, -40, 200, "WTR")
+        AddFreezer(200, "Freezer A")
         AddNode(203, "Freezer A", 1, -1, 200, "WTR", "BINARY-O/C")
         Dim Service As HostedService = HostedService.Idle()
         AddWTRReading(200, T0, 5, 5, 0, 1, -20)
@@ -172,9 +168,7 @@ Public Class AlarmTests
     ''' </summary>
     <Fact>
     Public Sub FreezerPowerChannelAlarmsOnPowerOff()
-        AddNode(220, "Freezer B", 10, -1, 220, "WTR")
-        AddNode(221, "Freezer B", 10, -1, 220, "WTR")
-        AddNode(222, "Freezer B", -10, -40, 220, "WTR")
+        AddFreezer(220, "Freezer B")
         AddNode(223, "Freezer B", 1, 0, 220, "WTR", "BINARY-O/O")
         Dim Service As HostedService = HostedService.Idle()
         AddWTRReading(220, T0, 5, 5, 0, 1, -20)
@@ -202,6 +196,16 @@ Public Class AlarmTests
         Assert.Contains("ALARM: Node Chiller-Outlet Temp" & vbLf & "45 C Exceeds Upper limit of 40.0", Sent)
         Assert.Contains("ALARM: Node UPS-Voltage" & vbLf & "250 C Exceeds Upper limit of 240.0", Sent)
         Assert.DoesNotContain("Inlet Temp", Sent)
+    End Sub
+
+    ''' <summary>
+    ''' A freezer's low stage current, high stage current and temperature channels, at NodeID to
+    ''' NodeID + 2; each test adds the channel at NodeID + 3.
+    ''' </summary>
+    Private Shared Sub AddFreezer(ByVal NodeID As Integer, ByVal Description As String)
+        AddNode(NodeID, Description, 10, -1, NodeID, "WTR")
+        AddNode(NodeID + 1, Description, 10, -1, NodeID, "WTR")
+        AddNode(NodeID + 2, Description, -10, -40, NodeID, "WTR")
     End Sub
 
     <Fact>
