@@ -98,8 +98,9 @@ Public Class SMSInterfaceClass
                 ' Each message taken is deleted by the index in its header ("+CMGL: 3"), so one
                 ' listed but not taken stays in the store.
                 For i As Integer = 0 To SMSEntrcnt - 1
-                    _logData.Log(SMS_del_msg & Trim(Mid(SMSEntry(i).Header, 7)), MODULE_NAME, clsLog._logLevelType.enmError)
-                    SerialPort.WriteLine(SMS_del_msg & Trim(Mid(SMSEntry(i).Header, 7)) & vbCr)
+                    index = Trim(Mid(SMSEntry(i).Header, 7))
+                    _logData.Log(SMS_del_msg & index, MODULE_NAME, clsLog._logLevelType.enmError)
+                    SerialPort.WriteLine(SMS_del_msg & index & vbCr)
                 Next
             End Try
         End Using
