@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 Imports Xunit
 
 ''' <summary>
-''' Alarms on new readings, through the service's own ticks (PLAN.md jobs 3, 4 and 5).
+''' Alarms on new readings, through the service's own ticks.
 ''' </summary>
 Public Class AlarmTests
 

@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' NodeInfoClass and SiteSettingsClass against the site database (PLAN.md jobs 9 and 10).
+''' NodeInfoClass and SiteSettingsClass against the site database.
 ''' </summary>
 Public Class DatabaseTests
 

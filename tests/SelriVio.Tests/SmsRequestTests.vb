@@ -1,8 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' SMS requests for readings by modem and by web, through the service's own ticks (PLAN.md jobs
-''' 6, 7 and 8).
+''' SMS requests for readings by modem and by web, through the service's own ticks.
 ''' </summary>
 Public Class SmsRequestTests
 
