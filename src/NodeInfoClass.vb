@@ -281,8 +281,7 @@ Public Class NodeInfoClass
         ' picks the newest reading. The cutoff is rendered with the local culture and sent as
         ' text, so SQL Server must parse that format.
         If (Duration <> 0) Then
-            Dim OldTS As Date = Now
-            Dim tsOLD As String = Convert.ToString(OldTS.AddHours(-Duration))
+            Dim tsOLD As String = Convert.ToString(Now.AddHours(-Duration))
             ' DECIMAL(6,1) rounds to one decimal place and holds at most 99999.9. A larger reading
             ' makes the query fail, which is logged and leaves the message empty.
             sqlquery = "SELECT TOP 1 NodeID, Cast(reading as DECIMAL(6,1)) as Reading, Timestamp FROM Readings_EngValue WHERE (Timestamp >= '" & tsOLD & "') AND (NodeID = " & Convert.ToString(NodeID) & ") ORDER BY Timestamp"
@@ -298,20 +297,20 @@ Public Class NodeInfoClass
                 Dim reader As SqlDataReader = sqlcmd.ExecuteReader()
                 Dim reading As String = ""
                 If (reader.Read) Then
-                    Dim rdd As String = NodeDetail(NodeID)
-                    Dim rdd1 As Double = reader(1)
+                    Dim detail As String = NodeDetail(NodeID)
+                    Dim value As Double = reader(1)
                     ' Only these three exact NodeDetail values map to words. Zero gives the first
                     ' word and any other value gives the second. Any other value containing BINARY
                     ' leaves the reading blank, so only the units show.
-                    If (rdd.Contains("BINARY")) Then
-                        Select Case rdd
+                    If (detail.Contains("BINARY")) Then
+                        Select Case detail
                             Case "BINARY-T/F"
-                                If (rdd1 = 0) Then reading = "FALSE" Else reading = "TRUE"
+                                If (value = 0) Then reading = "FALSE" Else reading = "TRUE"
 
                             Case "BINARY-A/I"
-                                If (rdd1 = 0) Then reading = "INACTIVE" Else reading = "ACTIVE"
+                                If (value = 0) Then reading = "INACTIVE" Else reading = "ACTIVE"
                             Case "BINARY-O/O"
-                                If (rdd1 = 0) Then reading = "OFF" Else reading = "ON"
+                                If (value = 0) Then reading = "OFF" Else reading = "ON"
 
                         End Select
                     Else
@@ -350,8 +349,7 @@ Public Class NodeInfoClass
         Dim LowStage As Double, HighStage As Double, Temperature As Double, DoorSwitch As String = ""
 
         If (Duration <> 0) Then
-            Dim OldTS As Date = Now
-            Dim tsOLD As String = Convert.ToString(OldTS.AddHours(-Duration))
+            Dim tsOLD As String = Convert.ToString(Now.AddHours(-Duration))
             ' The columns are read in this order: Reading1 is low stage, Reading2 is high stage,
             ' Reading5 is temperature and Reading4 is the door switch text.
             ' GetWTRReadingByTimeStamp reads the same order.
@@ -365,7 +363,6 @@ Public Class NodeInfoClass
                 Dim sqlcmd As New SqlCommand(sqlquery, sqlconn)
                 Dim reader As SqlDataReader = sqlcmd.ExecuteReader()
                 If (reader.Read) Then
-                    Dim rdd As String = NodeDetail(NodeID + 3)
                     LowStage = reader(1)
                     HighStage = reader(2)
                     Temperature = reader(3)
@@ -401,8 +398,7 @@ Public Class NodeInfoClass
         Dim InletTemp As Double, OutletTemp As Double, DeltaTemp As Double
 
         If (Duration <> 0) Then
-            Dim OldTS As Date = Now
-            Dim tsOLD As String = Convert.ToString(OldTS.AddHours(-Duration))
+            Dim tsOLD As String = Convert.ToString(Now.AddHours(-Duration))
             ' Reading3, Reading4 and Reading5 are the inlet, outlet and delta temperatures, with
             ' units from NodeID to NodeID+2.
             sqlquery = "SELECT TOP 1 NodeID, Reading3, Reading4, Reading5, Timestamp FROM WTR2Readings_EngValue WHERE (Timestamp >= '" & tsOLD & "') AND (NodeID = " & Convert.ToString(NodeID) & ") ORDER BY Timestamp"
@@ -416,7 +412,6 @@ Public Class NodeInfoClass
                 Dim sqlcmd As New SqlCommand(sqlquery, sqlconn)
                 Dim reader As SqlDataReader = sqlcmd.ExecuteReader()
                 If (reader.Read) Then
-                    Dim rdd As String = NodeDetail(NodeID + 3)
                     InletTemp = reader(1)
                     OutletTemp = reader(2)
                     DeltaTemp = reader(3)
@@ -449,8 +444,7 @@ Public Class NodeInfoClass
         Dim ACVoltage As Double, UPSTemp As Double, Resistance As Double
 
         If (Duration <> 0) Then
-            Dim OldTS As Date = Now
-            Dim tsOLD As String = Convert.ToString(OldTS.AddHours(-Duration))
+            Dim tsOLD As String = Convert.ToString(Now.AddHours(-Duration))
             sqlquery = "SELECT TOP 1 NodeID, Reading1, Reading2, Reading3, Timestamp FROM WTRUPSReadings_EngValue WHERE (Timestamp >= '" & tsOLD & "') AND (NodeID = " & Convert.ToString(NodeID) & ") ORDER BY Timestamp"
         Else
             sqlquery = "SELECT TOP 1 NodeID, Reading1, Reading2, Reading3, Timestamp FROM WTRUPSReadings_EngValue WHERE (NodeID = " + Convert.ToString(NodeID) + ") ORDER BY Timestamp DESC"
@@ -462,7 +456,6 @@ Public Class NodeInfoClass
                 Dim sqlcmd As New SqlCommand(sqlquery, sqlconn)
                 Dim reader As SqlDataReader = sqlcmd.ExecuteReader()
                 If (reader.Read) Then
-                    Dim rdd As String = NodeDetail(NodeID + 3)
                     ACVoltage = reader(1)
                     UPSTemp = reader(2)
                     ' A null resistance is shown as 0.
@@ -709,7 +702,7 @@ Public Class NodeInfoClass
         _logData.Log("exit GetReadingAndBatteryStatByTimeStamp()", MODULE_NAME)
     End Sub
 
-    Public Sub GetWTRReadingByTimeStamp(ByVal TS As String, ByRef nodeid As Integer, ByRef R1 As Double, ByRef R2 As Double, ByRef R3 As Double, ByRef R4 As Double)
+    Public Sub GetWTRReadingByTimeStamp(ByVal TS As String, ByRef nodeid As Integer, ByRef LowStageCurrent As Double, ByRef HighStageCurrent As Double, ByRef Temperature As Double, ByRef DoorSwitch As Double)
         _logData.Log("enter GetWTRReadingByTimeStamp()", MODULE_NAME)
 
         Dim sqlquery As String = "SELECT Top 1 nodeid, Reading1,Reading2,Reading5,Reading4 from WTRReadings_EngValue WHERE [Timestamp] = @ts"
@@ -722,17 +715,17 @@ Public Class NodeInfoClass
                 Dim reader As SqlDataReader = sqlcmd.ExecuteReader()
                 If (reader.Read) Then
                     nodeid = reader(0)
-                    R1 = reader(1)
-                    R2 = reader(2)
-                    R3 = reader(3)
+                    LowStageCurrent = reader(1)
+                    HighStageCurrent = reader(2)
+                    Temperature = reader(3)
                     ' The door switch text becomes 1 for exactly "OPEN" and 0 for anything else.
-                    R4 = IIf(reader(4) = "OPEN", 1, 0)
+                    DoorSwitch = IIf(reader(4) = "OPEN", 1, 0)
                 Else
                     nodeid = 0
-                    R1 = 0
-                    R2 = 0
-                    R3 = 0
-                    R4 = 0
+                    LowStageCurrent = 0
+                    HighStageCurrent = 0
+                    Temperature = 0
+                    DoorSwitch = 0
                 End If
                 sqlconn.Close()
             End Using
@@ -750,7 +743,7 @@ Public Class NodeInfoClass
         _logData.Log("exit GetWTRReadingByTimeStamp()", MODULE_NAME)
     End Sub
 
-    Public Sub GetWTR2ReadingByTimeStamp(ByVal TS As String, ByRef nodeid As Integer, ByRef R3 As Double, ByRef R4 As Double, ByRef R5 As Double)
+    Public Sub GetWTR2ReadingByTimeStamp(ByVal TS As String, ByRef nodeid As Integer, ByRef InletTemp As Double, ByRef OutletTemp As Double, ByRef DeltaTemp As Double)
         _logData.Log("enter GetWTR2ReadingByTimeStamp()", MODULE_NAME)
 
         Dim sqlquery As String = "SELECT Top 1 nodeid, Reading3,Reading4,Reading5 from WTR2Readings_EngValue WHERE [Timestamp] = @ts"
@@ -763,14 +756,14 @@ Public Class NodeInfoClass
                 Dim reader As SqlDataReader = sqlcmd.ExecuteReader()
                 If (reader.Read) Then
                     nodeid = reader(0)
-                    R3 = reader(1)
-                    R4 = reader(2)
-                    R5 = reader(3)
+                    InletTemp = reader(1)
+                    OutletTemp = reader(2)
+                    DeltaTemp = reader(3)
                 Else
                     nodeid = 0
-                    R3 = 0
-                    R4 = 0
-                    R5 = 0
+                    InletTemp = 0
+                    OutletTemp = 0
+                    DeltaTemp = 0
                 End If
                 sqlconn.Close()
             End Using
@@ -786,7 +779,7 @@ Public Class NodeInfoClass
 
     End Sub
 
-    Public Sub GetWTRUPS_ReadingByTimeStamp(ByVal TS As String, ByRef nodeid As Integer, ByRef R1 As Double, ByRef R2 As Double, ByRef R3 As Double)
+    Public Sub GetWTRUPS_ReadingByTimeStamp(ByVal TS As String, ByRef nodeid As Integer, ByRef ACVoltage As Double, ByRef UPSTemp As Double, ByRef Resistance As Double)
         _logData.Log("enter GetWTRUPS_ReadingByTimeStamp()", MODULE_NAME)
 
         Dim sqlquery As String = "SELECT Top 1 nodeid, Reading1,Reading2,Reading3 from WTRUPSReadings_EngValue WHERE [Timestamp] = @ts"
@@ -799,18 +792,18 @@ Public Class NodeInfoClass
                 Dim reader As SqlDataReader = sqlcmd.ExecuteReader()
                 If (reader.Read) Then
                     nodeid = reader(0)
-                    R1 = reader(1)
-                    R2 = reader(2)
+                    ACVoltage = reader(1)
+                    UPSTemp = reader(2)
                     If (reader(3) Is DBNull.Value) Then
-                        R3 = 0
+                        Resistance = 0
                     Else
-                        R3 = reader(3)
+                        Resistance = reader(3)
                     End If
                 Else
                     nodeid = 0
-                    R1 = 0
-                    R2 = 0
-                    R3 = 0
+                    ACVoltage = 0
+                    UPSTemp = 0
+                    Resistance = 0
                 End If
                 sqlconn.Close()
             End Using
@@ -831,7 +824,6 @@ Public Class NodeInfoClass
     Public Sub Initialize(Optional ByVal NodeID As Integer = 0)
         _logData.Log("enter Initialize()", MODULE_NAME)
 
-        Dim I As Integer = 0
         Dim sqlquery As String
         ' Once a read of every row has succeeded, every later call returns here without touching
         ' the database, whatever NodeID is passed. Only UpdateNodeSetting_Tripped and
@@ -901,21 +893,11 @@ Public Class NodeInfoClass
                     End If
 
                     'add to channel counter - total channel number
-                    Dim deviceid As Integer
-                    Dim nodeid3 As New Long
-                    deviceid = Convert.ToInt32(reader(0))
-                    nodeid3 = 0
-                    If (reader(11) Is DBNull.Value) Then
-                        nodeid3 = deviceid    'use channel ID
-                    Else
-                        nodeid3 = reader(11)
-                    End If
-
                     If (NodeID = 0) Then
-                        If (ChannelList.Count > 0 AndAlso ChannelList.ContainsKey(nodeid3)) Then
-                            ChannelList.Item(nodeid3) = ChannelList.Item(nodeid3) + 1
+                        If (ChannelList.Count > 0 AndAlso ChannelList.ContainsKey(Nodes(NodeID2).DeviceID)) Then
+                            ChannelList.Item(Nodes(NodeID2).DeviceID) = ChannelList.Item(Nodes(NodeID2).DeviceID) + 1
                         Else
-                            ChannelList.Add(nodeid3, 1)
+                            ChannelList.Add(Nodes(NodeID2).DeviceID, 1)
                         End If
                     End If
 
@@ -947,7 +929,6 @@ Public Class NodeInfoClass
 
         _logData.Log("enter GetNodeData()", MODULE_NAME)
 
-        Dim I As Integer = 0
         Dim sqlquery As String
         Dim NodeID As Integer
 
@@ -991,7 +972,6 @@ Public Class NodeInfoClass
         ' ReadDB is cleared before the write, so even a failed update makes the next Initialize
         ' reread.
         ReadDB = False 'force next initialize call to read from the database
-        Dim I As Integer = 0
         Dim tripped As Integer
         Dim sqlquery As String = ""
         tripped = IIf(TripData, 1, 0)
@@ -1007,7 +987,7 @@ Public Class NodeInfoClass
             Using sqlconn = New SqlConnection(ConnectionString)
                 sqlconn.Open()
                 Dim sqlcmd As New SqlCommand(sqlquery, sqlconn)
-                Dim result As Object = sqlcmd.ExecuteScalar()
+                sqlcmd.ExecuteScalar()
                 sqlconn.Close()
             End Using
 
@@ -1030,7 +1010,7 @@ Public Class NodeInfoClass
             Using sqlconn = New SqlConnection(ConnectionString)
                 sqlconn.Open()
                 Dim sqlcmd As New SqlCommand(sqlquery, sqlconn)
-                Dim result As Object = sqlcmd.ExecuteScalar()
+                sqlcmd.ExecuteScalar()
                 sqlconn.Close()
             End Using
 
@@ -1046,7 +1026,6 @@ Public Class NodeInfoClass
     Public Sub GetNodeStatus(ByVal NodeID As Integer, ByRef UCLStatus As Boolean, ByRef LCLStatus As Boolean)
         _logData.Log("enter GetNodeStatus()", MODULE_NAME)
 
-        Dim I As Integer = 0
         Dim sqlquery As String
         Dim bflag As Boolean = False
 
@@ -1081,7 +1060,6 @@ Public Class NodeInfoClass
     Public Sub GetWTRNodeStatus(ByVal NodeID As Integer, ByRef UCLStatus4 As Boolean, ByRef LCLStatus4 As Boolean, ByRef UCLStatus5 As Boolean, ByRef LCLStatus5 As Boolean)
         _logData.Log("enter GetWTRNodeStatus()", MODULE_NAME)
 
-        Dim I As Integer = 0
         Dim sqlquery As String
         Dim bflag As Boolean = False
 
@@ -1117,7 +1095,6 @@ Public Class NodeInfoClass
     Public Sub GetWTR2NodeStatus(ByVal NodeID As Integer, ByRef UCLStatus3 As Boolean, ByRef LCLStatus3 As Boolean, ByRef UCLStatus4 As Boolean, ByRef LCLStatus4 As Boolean, ByRef UCLStatus5 As Boolean, ByRef LCLStatus5 As Boolean)
         _logData.Log("enter GetWTR2NodeStatus()", MODULE_NAME)
 
-        Dim I As Integer = 0
         Dim sqlquery As String
         Dim bflag As Boolean = False
 
@@ -1158,7 +1135,6 @@ Public Class NodeInfoClass
     Public Sub GetWTRUPS_NodeStatus(ByVal NodeID As Integer, ByRef UCLStatus1 As Boolean, ByRef LCLStatus1 As Boolean, ByRef UCLStatus2 As Boolean, ByRef LCLStatus2 As Boolean, ByRef UCLStatus3 As Boolean, ByRef LCLStatus3 As Boolean)
         _logData.Log("enter GetWTRUPS_NodeStatus()", MODULE_NAME)
 
-        Dim I As Integer = 0
         Dim sqlquery As String
         Dim bflag As Boolean = False
 
