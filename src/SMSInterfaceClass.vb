@@ -141,33 +141,25 @@ Public Class SMSInterfaceClass
     End Sub
 
     ''' <summary>
-    ''' Commands come back separated by ";", and each one is split on "?". For "a?b?c,d", UP is
-    ''' {"c","d"}, which gives Phonenum "c" and Payload "?b?d". A command containing "??" first adds
-    ''' an extra entry with the fixed payload "[?][?]?".
+    ''' Commands come back separated by ";", and each one is split on "?". For "a?b?c,d",
+    ''' PhoneAndHours is {"c","d"}, which gives Phonenum "c" and Payload "?b?d". A command
+    ''' containing "??" first adds an extra entry with the fixed payload "[?][?]?".
     ''' </summary>
     Public Function Parse_WEBSMS(ByRef MsgCount As Integer, ByRef SiteSettings As SiteSettingsClass) As SMSMessage()
         _logData.Log("Enter ParseSMS();", MODULE_NAME, clsLog._logLevelType.enmDebug)
 
 
-        Dim tempStr As String
-
         Const MaxSize As Integer = 100
         Dim SMSEntry(MaxSize) As SMSInterfaceClass.SMSMessage
         Dim SMSEntrcnt As Integer = 0
 
-        Dim index As Integer
-        index = 0
-
-        Dim m_wbsnds As New TALVITRAWebService.Service
+        Dim m_webService As New TALVITRAWebService.Service
 
         If Proxy Then
             ProxyObject = New System.Net.WebProxy(ProxyString, True)
-            m_wbsnds.Proxy = ProxyObject
+            m_webService.Proxy = ProxyObject
 
         End If
-        tempStr = ""
-
-        Static intThreadID As Integer = 0
 
         If My.Computer.Network.IsAvailable Then
             _logData.Log("Network connection is OK", MODULE_NAME, clsLog._logLevelType.enmDebug)
@@ -181,24 +173,24 @@ Public Class SMSInterfaceClass
         Try
 
 
-            Dim strCommands As String = m_wbsnds.GetSMSCommand(SiteID, "")
+            Dim strCommands As String = m_webService.GetSMSCommand(SiteID, "")
             _logData.Log("GetCommand() = " & strCommands, MODULE_NAME, clsLog._logLevelType.enmDebug)
             If strCommands <> "" Then
-                Dim TP() As String = strCommands.Split(";")
-                Dim TU() As String
+                Dim Commands() As String = strCommands.Split(";")
+                Dim Fields() As String
                 Dim i As Integer = 0
-                MsgCount = TP.Length
-                For i = 0 To TP.Length - 1
+                MsgCount = Commands.Length
+                For i = 0 To Commands.Length - 1
                     ' input should be in the format [][]/ Test Message/909/0/1
                     '[Parameters][Command][.Net Command][Email Address][Phone Number]/[message]
                     '/ Test Message/909/0/1 is the SMS message that needs to be sent
-                    TU = TP(i).Split("?")
-                    If TU.Length > 2 Then
-                        Dim UP() As String
-                        UP = TU(2).Split(",")
-                        If TP(i).Contains("??") AndAlso SMSEntrcnt <= MaxSize Then
+                    Fields = Commands(i).Split("?")
+                    If Fields.Length > 2 Then
+                        Dim PhoneAndHours() As String
+                        PhoneAndHours = Fields(2).Split(",")
+                        If Commands(i).Contains("??") AndAlso SMSEntrcnt <= MaxSize Then
                             With SMSEntry(SMSEntrcnt)
-                                .Phonenum = Trim(UP(0))
+                                .Phonenum = Trim(PhoneAndHours(0))
                                 .Timestamp = Now
                                 .Payload = "[?][?]?"
 
@@ -209,11 +201,11 @@ Public Class SMSInterfaceClass
                         ' A command with an empty second part, or with no comma in its third part,
                         ' ends the loop. Later commands are then dropped, and MsgCount counts only
                         ' the entries added so far.
-                        If TU(1) <> "" AndAlso UP.Length > 1 AndAlso SMSEntrcnt <= MaxSize Then
+                        If Fields(1) <> "" AndAlso PhoneAndHours.Length > 1 AndAlso SMSEntrcnt <= MaxSize Then
                             With SMSEntry(SMSEntrcnt)
-                                .Phonenum = Trim(UP(0))
+                                .Phonenum = Trim(PhoneAndHours(0))
                                 .Timestamp = Now
-                                .Payload = "?" & TU(1) & "?" & UP(1)
+                                .Payload = "?" & Fields(1) & "?" & PhoneAndHours(1)
 
                             End With
                             SMSEntrcnt = SMSEntrcnt + 1
@@ -277,11 +269,10 @@ Public Class SMSInterfaceClass
                 _logData.Log("Error:" & ex.Message, MODULE_NAME, clsLog._logLevelType.enmError)
             End Try
 
-            Dim result2 As net.pmgateway.Reply
             Try
                 If Destination_Email <> "" Then
 
-                    result2 = ws.sendEmail(SMS_Code, Destination_Email, "Example Monitoring", Msg)
+                    ws.sendEmail(SMS_Code, Destination_Email, "Example Monitoring", Msg)
                 Else
                     _logData.Log("Email is missing.", MODULE_NAME, clsLog._logLevelType.enmError)
                 End If
@@ -315,7 +306,6 @@ Public Class SMSInterfaceClass
 
         _logData.Log("Enter Write_SMTPEmail() for " & Email, MODULE_NAME, clsLog._logLevelType.enmDebug)
 
-        Dim m_SendFrom As String = "Trouble"
         Try
 
 
