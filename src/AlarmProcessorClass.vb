@@ -26,7 +26,7 @@ Public Class AlarmProcessorClass
         Dim MaxNodeID As Integer
         Dim value As Double
         Dim nodeDetail As String
-        Dim _tripped As Boolean
+        Dim _moreNodes As Boolean
         Dim _notiStr As String = ""
 
         Dim tmpStr As String
@@ -37,14 +37,14 @@ Public Class AlarmProcessorClass
         _notiStr = ""
         value = 0
         nodeDetail = ""
-        _tripped = True
+        _moreNodes = True
         Try
             With NodeInfo
                 .GetReadingByTimeStamp(TS, MaxNodeID, value)
                 ' Walks consecutive node IDs that share a DeviceID and reads each one at the same
                 ' timestamp. The walk stops at the first node whose DeviceID differs or whose
                 ' reading for TS cannot be found.
-                While (_tripped = True)
+                While (_moreNodes = True)
 
                     nodeDetail = NodeInfo.NodeDetail(MaxNodeID)
 
@@ -111,11 +111,11 @@ Public Class AlarmProcessorClass
                         MaxNodeID += 1
 
                         If (.GetReadingByTimeStampAndNodeID(TS, MaxNodeID, value) = False) Then
-                            _tripped = False
+                            _moreNodes = False
                         End If
 
                     Else
-                        _tripped = False
+                        _moreNodes = False
                     End If
 
                 End While
@@ -123,7 +123,7 @@ Public Class AlarmProcessorClass
             End With
 
             ' Sent once, after the walk: the alarms of every node that alarmed, one after another.
-            SendNotification(_notiStr.ToString, SMSInterface, SiteSettings)
+            SendNotification(_notiStr, SMSInterface, SiteSettings)
 
         Catch ex As Exception
             ' An exception before the send means nothing goes out for this call, though the
@@ -243,7 +243,7 @@ Public Class AlarmProcessorClass
                 End If
             End With
 
-            SendNotification(_notiStr.ToString, SMSInterface, SiteSettings)
+            SendNotification(_notiStr, SMSInterface, SiteSettings)
 
         Catch ex As Exception
             _logData.Log(ex.Message, MODULE_NAME, TextLogger.clsLog._logLevelType.error)
