@@ -183,7 +183,6 @@ Public Class SiteSettingsClass
             _logData.Log("AT COMPORT=" & ComPortRead, MODULE_NAME, clsLog._logLevelType.enmDebug)
 
 
-            SQL = ""
             SQL = "SELECT Phonenum,Email FROM SMSRecipients"
 
 
