@@ -249,11 +249,10 @@ Public Class SMSInterfaceClass
             If SMS_Code = "" Then SMS_Code = "YOUR_SMS_CODE" ' default
 
 
-            SMS_CodeRegKey.Close()
-
             Dim ws As New net.pmgateway.TxTNotifyServiceServiceWse
-            ws.Username = Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Cypress", "SMS_Username", "")
-            ws.Password = Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\Cypress", "SMS_Password", "")
+            ws.Username = SMS_CodeRegKey.GetValue("SMS_Username", "")
+            ws.Password = SMS_CodeRegKey.GetValue("SMS_Password", "")
+            SMS_CodeRegKey.Close()
             Dim result As net.pmgateway.Reply = Nothing
             ' The SMS and email sends each have their own Try, so a failed SMS still lets the
             ' email go out.
